@@ -101,7 +101,7 @@ Module Common
     Public AppName As String = System.Reflection.Assembly.GetExecutingAssembly.GetName.Name
     Public AppMajorVer As String = CType(System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Major, String)
     Public AppMinorVer As String = CType(System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.Minor, String)
-    Public AppPath As String = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+    Public AppPath As String = IO.Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath)
     Public SupportEmail As String = "support@company.example"
     Public RegSettingsPath As String = "Software\WeltaDor\" & AppName & "\Settings"
     Public xsdApplicationData As String = AppPath & "\MyNotes.xsd"

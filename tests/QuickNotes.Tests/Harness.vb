@@ -1,0 +1,166 @@
+Imports System.Reflection
+Imports System.Threading
+Imports QuickNotes
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the program on a thread of its own, on a new phone (a temporary WINMOBILE_HOME and data
+''' file), and answers the dialogs it opens as a user would. A dialog that no answer expects is
+''' cancelled after a while and fails the test, so no test waits on a person.
+''' </summary>
+Friend Module Harness
+    Friend Home As String
+    Friend Messages As List(Of String)
+    Private Answers As Queue(Of Func(Of Form, Action))
+    Private Failures As List(Of String)
+    Private Handled As HashSet(Of Form)
+    Private WaitingSince As Date
+
+    Friend Function Note(ByVal key As Integer, ByVal title As String, Optional ByVal category As Integer = -1, Optional ByVal importance As Integer = 1, Optional ByVal day As Integer = 1, Optional ByVal desc As String = "text") As String
+        Return String.Format("<ApplicationData><key>{0}</key><title>{1}</title><desc>{5}</desc><datetime>2026-12-{4:00}T10:00:00</datetime><category>{2}</category><importance>{3}</importance></ApplicationData>", key, title, category, importance, day, desc)
+    End Function
+
+    Friend Function Cat(ByVal id As Integer, ByVal name As String) As String
+        Return String.Format("<Categories><id>{0}</id><name>{1}</name></Categories>", id, name)
+    End Function
+
+    ''' <summary>
+    ''' Runs the test body on a new phone whose data file holds the rows given, on a new UI thread.
+    ''' </summary>
+    Friend Sub OnPhone(ByVal rows As String, ByVal body As Action)
+        Home = Path.Combine(Path.GetTempPath(), "quicknotes-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Home)
+        Environment.SetEnvironmentVariable("WINMOBILE_HOME", Home)
+        Common.xmlApplicationData = Path.Combine(Home, "MyNotes.xml")
+        If rows IsNot Nothing Then File.WriteAllText(Common.xmlApplicationData, "<MyNotes>" & rows & "</MyNotes>")
+        OnUiThread(body)
+    End Sub
+
+    ''' <summary>
+    ''' Runs body on a new thread with its own message queue: the program's Exit ends the queue of
+    ''' the thread that calls it.
+    ''' </summary>
+    Friend Sub OnUiThread(ByVal body As Action)
+        Messages = New List(Of String)
+        Answers = New Queue(Of Func(Of Form, Action))
+        Failures = New List(Of String)
+        Handled = New HashSet(Of Form)
+        Dim t As New Thread(
+            Sub()
+                Dim ticker As New System.Windows.Forms.Timer()
+                ticker.Interval = 50
+                AddHandler ticker.Tick, AddressOf Tick
+                ticker.Start()
+                Try
+                    body()
+                Catch ex As Exception
+                    Failures.Add(ex.ToString())
+                End Try
+                ticker.Stop()
+                For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                    f.Dispose()
+                Next
+            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        t.Join()
+        If Answers.Count > 0 Then Failures.Add(Answers.Count & " expected dialog(s) never shown")
+        Assert.True(Failures.Count = 0, String.Join(vbLf, Failures))
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next dialog, which must be a T, with act.
+    ''' </summary>
+    Friend Sub Answer(Of T As Form)(ByVal act As Action(Of T))
+        Answers.Enqueue(Function(f As Form) If(TypeOf f Is T, Sub() act(CType(f, T)), Nothing))
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next message box with the button given; its text goes to Messages.
+    ''' </summary>
+    Friend Sub AnswerMessage(ByVal result As DialogResult)
+        Answers.Enqueue(Function(f As Form) If(f.GetType().Name <> "MessageBoxForm", Nothing,
+            Sub()
+                Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                f.DialogResult = result
+            End Sub))
+    End Sub
+
+    ''' <summary>
+    ''' Lets the message loop run until done gives True, for at most ten seconds.
+    ''' </summary>
+    Friend Function PumpUntil(ByVal done As Func(Of Boolean)) As Boolean
+        Dim limit As Date = Date.Now.AddSeconds(10)
+        Do Until done() OrElse Date.Now > limit
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+        Return done()
+    End Function
+
+    ''' <summary>
+    ''' Starts the program as Main does, without its message loop: the tests pump it.
+    ''' </summary>
+    Friend Function StartProgram() As MainForm
+        Dim main As New MainForm()
+        main.Show()
+        Return main
+    End Function
+
+    Friend Function ReadSetting(ByVal name As String) As String
+        Dim hKey As Integer = RegistryOpenKey(RegSettingsPath)
+        ReadSetting = RegistryGetValue(hKey, name)
+        RegistryCloseKey(hKey)
+    End Function
+
+    Friend Sub WriteSetting(ByVal name As String, ByVal value As String)
+        Dim hKey As Integer = RegistryOpenKey(RegSettingsPath)
+        RegistrySetValue(hKey, name, value)
+        RegistryCloseKey(hKey)
+    End Sub
+
+    ''' <summary>
+    ''' InitializeReg reads the settings after ShowDate and EnableSMS only once Options has saved
+    ''' those two (CBool of an empty value ends the reading).
+    ''' </summary>
+    Friend Sub OptionsSavedOnce()
+        WriteSetting("ShowDate", "False")
+        WriteSetting("EnableSMS", "False")
+    End Sub
+
+    Friend Function Titles(ByVal main As MainForm) As String()
+        Return main.lvwNotes.Items.Cast(Of ListViewItem).Select(Function(li) li.Text).ToArray()
+    End Function
+
+    Friend Function CategoryNames(ByVal combo As ComboBox) As String()
+        Return combo.Items.Cast(Of ComboItem).Select(Function(c) c.ItemName).ToArray()
+    End Function
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not Handled.Contains(f))
+        If top Is Nothing Then
+            WaitingSince = Date.Now
+            Exit Sub
+        End If
+        Dim act As Action = If(Answers.Count > 0, Answers.Peek()(top), Nothing)
+        If act IsNot Nothing Then
+            ' Answered from the message loop rather than from this tick, so that a dialog that the
+            ' answer opens is answered too.
+            Answers.Dequeue()
+            Handled.Add(top)
+            top.BeginInvoke(New MethodInvoker(
+                Sub()
+                    Try
+                        act()
+                    Catch ex As Exception
+                        Failures.Add(ex.ToString())
+                    End Try
+                End Sub))
+        ElseIf Date.Now - WaitingSince > TimeSpan.FromSeconds(5) Then
+            Failures.Add("Unexpected dialog " & top.GetType().Name & " '" & top.Text & "'")
+            Handled.Add(top)
+            top.DialogResult = DialogResult.Cancel
+        End If
+    End Sub
+End Module

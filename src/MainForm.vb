@@ -79,7 +79,7 @@ Public Class MainForm
                 Dim li As ListViewItem
                 Dim strSelect, strSort As String
                 lvwNotes.Items.Clear()
-                strSort = msSortField & " " & GetSortType(miSortType)
+                strSort = IIf(msSortField.ToLower = "date", "datetime", msSortField) & " " & GetSortType(miSortType)
                 If CboCategory.SelectedIndex >= 0 Then
                     ' Combo values are stored as strings and compared numerically here, so the "+"
                     ' below joins text rather than adding numbers.

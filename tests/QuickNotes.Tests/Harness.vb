@@ -26,22 +26,29 @@ Friend Module Harness
     End Function
 
     ''' <summary>
-    ''' Runs the test body on a new phone whose data file holds the rows given, on a new UI thread.
+    ''' Runs each body, one after the other, each on a new UI thread, on a new phone whose data file
+    ''' holds the rows given.
     ''' </summary>
-    Friend Sub OnPhone(ByVal rows As String, ByVal body As Action)
+    Friend Sub OnPhone(ByVal rows As String, ByVal ParamArray bodies() As Action)
         Home = Path.Combine(Path.GetTempPath(), "quicknotes-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Home)
         Environment.SetEnvironmentVariable("WINMOBILE_HOME", Home)
         Common.xmlApplicationData = Path.Combine(Home, "MyNotes.xml")
         If rows IsNot Nothing Then File.WriteAllText(Common.xmlApplicationData, "<MyNotes>" & rows & "</MyNotes>")
-        OnUiThread(body)
+        Try
+            For Each body As Action In bodies
+                OnUiThread(body)
+            Next
+        Finally
+            Directory.Delete(Home, True)
+        End Try
     End Sub
 
     ''' <summary>
     ''' Runs body on a new thread with its own message queue: the program's Exit ends the queue of
     ''' the thread that calls it.
     ''' </summary>
-    Friend Sub OnUiThread(ByVal body As Action)
+    Private Sub OnUiThread(ByVal body As Action)
         Messages = New List(Of String)
         Answers = New Queue(Of Func(Of Form, Action))
         Failures = New List(Of String)
@@ -127,6 +134,29 @@ Friend Module Harness
     Friend Sub OptionsSavedOnce()
         WriteSetting("ShowDate", "False")
         WriteSetting("EnableSMS", "False")
+    End Sub
+
+    ''' <summary>
+    ''' The notes that the data file holds now.
+    ''' </summary>
+    Friend Function StoredNotes() As DataRow()
+        Dim ds As New DataSet()
+        ds.ReadXmlSchema(Common.xsdApplicationData)
+        ds.ReadXml(Common.xmlApplicationData)
+        Return ds.Tables(Common.TableName).Select("", "key")
+    End Function
+
+    ''' <summary>
+    ''' Raises KeyDown and KeyUp of the key on the control, as a key press does.
+    ''' </summary>
+    Friend Sub PressKey(ByVal target As Control, ByVal key As Keys)
+        For Each handler As String In {"OnKeyDown", "OnKeyUp"}
+            GetType(Control).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New KeyEventArgs(key)})
+        Next
+    End Sub
+
+    Friend Sub FocusNote(ByVal main As MainForm, ByVal title As String)
+        main.lvwNotes.Items.Cast(Of ListViewItem).Single(Function(li) li.Text = title).Focused = True
     End Sub
 
     Friend Function Titles(ByVal main As MainForm) As String()

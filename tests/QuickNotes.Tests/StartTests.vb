@@ -47,8 +47,7 @@ Public Class StartTests
                 Assert.Matches("^\d{3,}:000:000$", ReadSetting("ColWidth"))
                 Assert.Equal(Common.xmlApplicationData, ReadSetting("DataFilePath"))
                 Assert.Equal("", ReadSetting("FileLock"))
-            End Sub)
-        OnUiThread(
+            End Sub,
             Sub()
                 Dim main As MainForm = StartProgram()
                 Assert.Equal("Work", main.CboCategory.Text)

@@ -203,7 +203,8 @@ Public Class MainForm
                 ' Cancel ends the application only when no days are left. OK makes the licence
                 ' count as valid for this session.
                 If dlgRes = Windows.Forms.DialogResult.Cancel And iDaysLeft <= 0 Then
-                    System.Windows.Forms.Application.Exit()
+                    ' Exit runs once Load has returned: Mono cannot close a form inside its own Load.
+                    Me.BeginInvoke(New MethodInvoker(AddressOf System.Windows.Forms.Application.Exit))
                     Exit Sub
                 ElseIf dlgRes = Windows.Forms.DialogResult.OK Then
                     msLicenseInfo = "Valid"

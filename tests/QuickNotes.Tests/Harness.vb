@@ -15,6 +15,7 @@ Friend Module Harness
     Private Answers As Queue(Of Func(Of Form, Action))
     Private Failures As List(Of String)
     Private Handled As HashSet(Of Form)
+    Private Waiting As Form
     Private WaitingSince As Date
 
     Friend Function Note(ByVal key As Integer, ByVal title As String, Optional ByVal category As Integer = -1, Optional ByVal importance As Integer = 1, Optional ByVal day As Integer = 1, Optional ByVal desc As String = "text") As String
@@ -168,12 +169,13 @@ Friend Module Harness
     End Function
 
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
-        Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not Handled.Contains(f))
-        If top Is Nothing Then
+        Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+        If top IsNot Waiting Then
+            Waiting = top
             WaitingSince = Date.Now
-            Exit Sub
         End If
-        Dim act As Action = If(Answers.Count > 0, Answers.Peek()(top), Nothing)
+        If top Is Nothing Then Exit Sub
+        Dim act As Action = If(Answers.Count > 0 AndAlso Not Handled.Contains(top), Answers.Peek()(top), Nothing)
         If act IsNot Nothing Then
             ' Answered from the message loop rather than from this tick, so that a dialog that the
             ' answer opens is answered too.
@@ -188,8 +190,8 @@ Friend Module Harness
                     End Try
                 End Sub))
         ElseIf Date.Now - WaitingSince > TimeSpan.FromSeconds(5) Then
-            Failures.Add("Unexpected dialog " & top.GetType().Name & " '" & top.Text & "'")
-            Handled.Add(top)
+            Failures.Add("Dialog left open: " & top.GetType().Name & " '" & top.Text & "'")
+            WaitingSince = Date.Now
             top.DialogResult = DialogResult.Cancel
         End If
     End Sub

@@ -216,6 +216,7 @@ Partial Public Class Category
         Dim id As Int32 = Convert.ToInt32(Me.ListCategories.FocusedItem.SubItems.Item(1).Text)
         If Me.CategoryData.DeleteCategory(id, True) Then
             Me.ListCategories.Items.Remove(Me.ListCategories.FocusedItem)
+            Me.CategoryChanged = True
         End If
 
         If Me.ListCategories.Items.Count <= 0 Then

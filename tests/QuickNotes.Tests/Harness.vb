@@ -96,10 +96,21 @@ Friend Module Harness
     End Sub
 
     ''' <summary>
-    ''' Lets the message loop run until done gives True, for at most ten seconds.
+    ''' Answers the next contact chooser by picking the entry given.
     ''' </summary>
-    Friend Function PumpUntil(ByVal done As Func(Of Boolean)) As Boolean
-        Dim limit As Date = Date.Now.AddSeconds(10)
+    Friend Sub AnswerContacts(ByVal pick As String)
+        Answer(Of Form)(
+            Sub(f)
+                f.Controls.OfType(Of ListBox).Single().SelectedItem = pick
+                f.Controls.OfType(Of Button).Single(Function(b) b.Text = "Select").PerformClick()
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Lets the message loop run until done gives True, for at most the seconds given.
+    ''' </summary>
+    Friend Function PumpUntil(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean
+        Dim limit As Date = Date.Now.AddSeconds(seconds)
         Do Until done() OrElse Date.Now > limit
             Application.DoEvents()
             Thread.Sleep(20)
@@ -157,7 +168,11 @@ Friend Module Harness
     End Sub
 
     Friend Sub FocusNote(ByVal main As MainForm, ByVal title As String)
-        main.lvwNotes.Items.Cast(Of ListViewItem).Single(Function(li) li.Text = title).Focused = True
+        FocusItem(main.lvwNotes, title)
+    End Sub
+
+    Friend Sub FocusItem(ByVal list As ListView, ByVal text As String)
+        list.Items.Cast(Of ListViewItem).Single(Function(li) li.Text = text).Focused = True
     End Sub
 
     Friend Function Titles(ByVal main As MainForm) As String()

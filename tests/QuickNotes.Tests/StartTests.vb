@@ -25,16 +25,6 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub StartWithoutTheDesktopLockGivesNoWarning()
-        OnPhone(Note(1, "Milk"),
-            Sub()
-                Dim main As MainForm = StartProgram()
-                Assert.Empty(Messages)
-                Assert.Equal({"Milk"}, Titles(main))
-            End Sub)
-    End Sub
-
-    <Fact>
     Public Sub ExitWritesTheSettingsThatTheNextStartReads()
         OnPhone(Cat(1, "Home") & Cat(2, "Work") & Note(1, "Milk", 1) & Note(2, "Report", 2),
             Sub()

@@ -11,6 +11,7 @@
  *  - GetFocus and SendMessage, for the keypad's input mode, which has no desktop meaning: they
  *    do nothing and return 0.
  */
+#include <iconv.h>
 #include <spawn.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -52,22 +53,29 @@ static void home_path(char *out, size_t size, const char *name)
     }
 }
 
+/* Whether a line of the registry file, key<TAB>name<TAB>value, holds key/name; value points past it. */
+static int line_holds(char *line, const char *key, const char *name, char **value)
+{
+    line[strcspn(line, "\r\n")] = 0;
+    char *tab1 = strchr(line, '\t');
+    char *tab2 = tab1 ? strchr(tab1 + 1, '\t') : NULL;
+    if (!tab2) return 0;
+    *tab1 = *tab2 = 0;
+    *value = tab2 + 1;
+    return strcasecmp(line, key) == 0 && strcasecmp(tab1 + 1, name) == 0;
+}
+
 /* Finds key/name in the registry file; copies the value into value (at most size bytes). */
 static int registry_read(const char *key, const char *name, char *value, size_t size)
 {
-    char path[1024], line[MAX_LINE];
+    char path[1024], line[MAX_LINE], *stored;
     int found = 0;
     home_path(path, sizeof path, "registry");
     FILE *f = fopen(path, "r");
     if (!f) return 0;
     while (fgets(line, sizeof line, f)) {
-        line[strcspn(line, "\r\n")] = 0;
-        char *tab1 = strchr(line, '\t');
-        char *tab2 = tab1 ? strchr(tab1 + 1, '\t') : NULL;
-        if (!tab2) continue;
-        *tab1 = *tab2 = 0;
-        if (strcasecmp(line, key) == 0 && strcasecmp(tab1 + 1, name) == 0) {
-            snprintf(value, size, "%s", tab2 + 1);
+        if (line_holds(line, key, name, &stored)) {
+            snprintf(value, size, "%s", stored);
             found = 1;
         }
     }
@@ -78,7 +86,7 @@ static int registry_read(const char *key, const char *name, char *value, size_t 
 /* Writes the registry file again with key/name set to value. */
 static int registry_write(const char *key, const char *name, const char *value)
 {
-    char path[1024], temp[1100], line[MAX_LINE], copy[MAX_LINE];
+    char path[1024], temp[1100], line[MAX_LINE], copy[MAX_LINE], *stored;
     home_path(path, sizeof path, "registry");
     snprintf(temp, sizeof temp, "%s.new", path);
     FILE *out = fopen(temp, "w");
@@ -87,14 +95,7 @@ static int registry_write(const char *key, const char *name, const char *value)
     if (in) {
         while (fgets(line, sizeof line, in)) {
             snprintf(copy, sizeof copy, "%s", line);
-            line[strcspn(line, "\r\n")] = 0;
-            char *tab1 = strchr(line, '\t');
-            char *tab2 = tab1 ? strchr(tab1 + 1, '\t') : NULL;
-            if (tab2) {
-                *tab1 = *tab2 = 0;
-                if (strcasecmp(line, key) == 0 && strcasecmp(tab1 + 1, name) == 0) continue;
-            }
-            fputs(copy, out);
+            if (!line_holds(line, key, name, &stored)) fputs(copy, out);
         }
         fclose(in);
     }
@@ -189,35 +190,21 @@ typedef struct {
 
 int ShellExecuteEx(SHELLEXECUTEINFO *info)
 {
-    char file[4096];
-    size_t n = 0;
-    const unsigned short *p;
+    char file[4096], *in, *out = file;
+    size_t in_left = 0, out_left = sizeof file - 1;
     if (!info || !info->lpFile) return 0;
     /* UTF-16 to UTF-8, backslashes turned into slashes. */
-    for (p = info->lpFile; *p && n + 4 < sizeof file; p++) {
-        unsigned int c = *p;
-        if (c >= 0xD800 && c <= 0xDBFF && p[1] >= 0xDC00 && p[1] <= 0xDFFF) {
-            c = 0x10000 + ((c - 0xD800) << 10) + (p[1] - 0xDC00);
-            p++;
-        }
-        if (c == '\\') c = '/';
-        if (c < 0x80) {
-            file[n++] = (char)c;
-        } else if (c < 0x800) {
-            file[n++] = (char)(0xC0 | (c >> 6));
-            file[n++] = (char)(0x80 | (c & 0x3F));
-        } else if (c < 0x10000) {
-            file[n++] = (char)(0xE0 | (c >> 12));
-            file[n++] = (char)(0x80 | ((c >> 6) & 0x3F));
-            file[n++] = (char)(0x80 | (c & 0x3F));
-        } else {
-            file[n++] = (char)(0xF0 | (c >> 18));
-            file[n++] = (char)(0x80 | ((c >> 12) & 0x3F));
-            file[n++] = (char)(0x80 | ((c >> 6) & 0x3F));
-            file[n++] = (char)(0x80 | (c & 0x3F));
-        }
+    while (info->lpFile[in_left]) in_left++;
+    in_left *= 2;
+    in = (char *)info->lpFile;
+    iconv_t cd = iconv_open("UTF-8", "UTF-16LE");
+    if (cd == (iconv_t)-1) return 0;
+    iconv(cd, &in, &in_left, &out, &out_left);
+    iconv_close(cd);
+    *out = 0;
+    for (out = file; *out; out++) {
+        if (*out == '\\') *out = '/';
     }
-    file[n] = 0;
 
     const char *opener = getenv("WINMOBILE_OPENER");
     if (!opener || !*opener) opener = "xdg-open";

@@ -4,11 +4,11 @@ Imports QuickNotes
 ''' Jobs 3 to 8: add, edit, duplicate, view, delete the selected note, delete all shown.
 ''' </summary>
 Public Class NoteTests
-    Private Const Notes As String = "<Categories><id>1</id><name>Home</name></Categories><Categories><id>2</id><name>Work</name></Categories>"
+    Private Shared ReadOnly Categories As String = Cat(1, "Home") & Cat(2, "Work")
 
     <Fact>
     Public Sub AddSavesTheNoteInTheCategoryShownAndListsItWithItsImportanceIcon()
-        OnPhone(Notes & Note(1, "Milk", 1),
+        OnPhone(Categories & Note(1, "Milk", 1),
             Sub()
                 Dim main As MainForm = StartProgram()
                 main.CboCategory.SelectedIndex = 2
@@ -31,7 +31,7 @@ Public Class NoteTests
 
     <Fact>
     Public Sub CancelledAddSavesNothing()
-        OnPhone(Notes & Note(1, "Milk", 1),
+        OnPhone(Categories & Note(1, "Milk", 1),
             Sub()
                 Dim main As MainForm = StartProgram()
                 Answer(Of EditForm)(
@@ -47,7 +47,7 @@ Public Class NoteTests
 
     <Fact>
     Public Sub EditFillsTheFormFromTheFocusedNoteAndSavesTheChange()
-        OnPhone(Notes & Note(1, "Milk", 1, 2, desc:="Two litres") & Note(2, "Report", 2),
+        OnPhone(Categories & Note(1, "Milk", 1, 2, desc:="Two litres") & Note(2, "Report", 2),
             Sub()
                 Dim main As MainForm = StartProgram()
                 FocusNote(main, "Milk")
@@ -70,7 +70,7 @@ Public Class NoteTests
 
     <Fact>
     Public Sub AnEditThatMovesTheNoteOutOfTheCategoryShownTakesItOffTheList()
-        OnPhone(Notes & Note(1, "Milk", 1) & Note(2, "Bread", 1),
+        OnPhone(Categories & Note(1, "Milk", 1) & Note(2, "Bread", 1),
             Sub()
                 Dim main As MainForm = StartProgram()
                 main.CboCategory.SelectedIndex = 1
@@ -88,7 +88,7 @@ Public Class NoteTests
 
     <Fact>
     Public Sub DuplicateSavesACopyOfTheFocusedNoteAsANewNote()
-        OnPhone(Notes & Note(1, "Milk", 1, 2, desc:="Two litres"),
+        OnPhone(Categories & Note(1, "Milk", 1, 2, desc:="Two litres"),
             Sub()
                 Dim main As MainForm = StartProgram()
                 FocusNote(main, "Milk")
@@ -108,7 +108,7 @@ Public Class NoteTests
 
     <Fact>
     Public Sub ViewShowsTheNoteAndWalksTheListThenEditsTheNoteShown()
-        OnPhone(Notes & Note(1, "Apples", desc:="red", day:=3) & Note(2, "Bread", desc:="rye") & Note(3, "Cheese", desc:="brie"),
+        OnPhone(Categories & Note(1, "Apples", desc:="red", day:=3) & Note(2, "Bread", desc:="rye") & Note(3, "Cheese", desc:="brie"),
             Sub()
                 Dim main As MainForm = StartProgram()
                 FocusNote(main, "Bread")
@@ -139,7 +139,7 @@ Public Class NoteTests
 
     <Fact>
     Public Sub DeleteSelectedRemovesTheNoteOnlyWhenConfirmed()
-        OnPhone(Notes & Note(1, "Milk") & Note(2, "Bread"),
+        OnPhone(Categories & Note(1, "Milk") & Note(2, "Bread"),
             Sub()
                 Dim main As MainForm = StartProgram()
                 FocusNote(main, "Milk")
@@ -156,7 +156,7 @@ Public Class NoteTests
 
     <Fact>
     Public Sub DeleteAllUnderAllEmptiesTheFileAfterTwoConfirmations()
-        OnPhone(Notes & Note(1, "Milk", 1) & Note(2, "Report", 2),
+        OnPhone(Categories & Note(1, "Milk", 1) & Note(2, "Report", 2),
             Sub()
                 Dim main As MainForm = StartProgram()
                 AnswerMessage(DialogResult.Yes)
@@ -175,7 +175,7 @@ Public Class NoteTests
 
     <Fact>
     Public Sub DeleteAllUnderACategoryDeletesOnlyItsNotes()
-        OnPhone(Notes & Note(1, "Milk", 1) & Note(2, "Report", 2) & Note(3, "Bread", 1),
+        OnPhone(Categories & Note(1, "Milk", 1) & Note(2, "Report", 2) & Note(3, "Bread", 1),
             Sub()
                 Dim main As MainForm = StartProgram()
                 main.CboCategory.SelectedIndex = 1

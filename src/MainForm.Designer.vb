@@ -221,6 +221,7 @@ Partial Class MainForm
         Me.CboCategory.Items.Add("Personal")
         Me.CboCategory.Items.Add("Business")
         Me.CboCategory.Items.Add("Undefined")
+        Me.CboCategory.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.CboCategory.Location = New System.Drawing.Point(3, 1)
         Me.CboCategory.Size = New System.Drawing.Size(235, 28)
         '

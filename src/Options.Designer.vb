@@ -123,6 +123,7 @@ Partial Class Options
         Me.CboFont.Items.Add("Small")
         Me.CboFont.Items.Add("Medium")
         Me.CboFont.Items.Add("Large")
+        Me.CboFont.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.CboFont.Location = New System.Drawing.Point(80, 3)
         Me.CboFont.Size = New System.Drawing.Size(147, 29)
         '
@@ -131,6 +132,7 @@ Partial Class Options
         Me.CboSort.Items.Add("Title")
         Me.CboSort.Items.Add("Date")
         Me.CboSort.Items.Add("Importance")
+        Me.CboSort.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.CboSort.Location = New System.Drawing.Point(80, 38)
         Me.CboSort.Size = New System.Drawing.Size(146, 29)
         '
@@ -138,6 +140,7 @@ Partial Class Options
         '
         Me.CboSortType.Items.Add("Ascending")
         Me.CboSortType.Items.Add("Descending")
+        Me.CboSortType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.CboSortType.Location = New System.Drawing.Point(80, 73)
         Me.CboSortType.Size = New System.Drawing.Size(146, 29)
         '

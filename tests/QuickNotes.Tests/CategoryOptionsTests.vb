@@ -76,6 +76,9 @@ Public Class CategoryOptionsTests
                 o.CboFont.SelectedIndex = font - 1
                 o.CboSort.SelectedItem = sortField
                 o.CboSortType.SelectedIndex = sort - 1
+                For Each box As ComboBox In {o.CboFont, o.CboSort, o.CboSortType}
+                    TypeKeys(box, "{ENTER}")
+                Next
                 o.mnuDone.PerformClick()
             End Sub)
         main.mnuOptions.PerformClick()

@@ -167,6 +167,20 @@ Friend Module Harness
         Next
     End Sub
 
+    ''' <summary>
+    ''' Types the keys (SendKeys' notation) into the focused control through the display's event
+    ''' queue, as a key from the keyboard arrives. SendKeys itself sends to the active window,
+    ''' which Xvfb without a window manager never names.
+    ''' </summary>
+    Friend Sub TypeKeys(ByVal target As Control, ByVal keys As String)
+        target.Focus()
+        GetType(SendKeys).GetMethod("Parse", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {keys})
+        Dim queue As Queue = GetType(SendKeys).GetField("keys", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("SendInput", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {target.Handle, queue})
+        queue.Clear()
+        Application.DoEvents()
+    End Sub
+
     Friend Sub FocusNote(ByVal main As MainForm, ByVal title As String)
         FocusItem(main.lvwNotes, title)
     End Sub

@@ -178,7 +178,7 @@ Public Class NoteTests
         OnPhone(Categories & Note(1, "Milk", 1) & Note(2, "Report", 2) & Note(3, "Bread", 1),
             Sub()
                 Dim main As MainForm = StartProgram()
-                main.CboCategory.SelectedIndex = 1
+                TypeKeys(main.CboCategory, "{DOWN}{ENTER}")
                 AnswerMessage(DialogResult.Yes)
                 AnswerMessage(DialogResult.Yes)
                 main.mnuMenuDeleteAll.PerformClick()

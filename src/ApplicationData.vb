@@ -51,9 +51,10 @@ Public Class ApplicationData
     Public Function GetAll() As DataSet
         ' Any read error is swallowed. The dataset keeps whatever it held, which after
         ' construction is the schema with empty tables.
+        Dim fs As FileStream = Nothing
         Try
             'open a filestream to access the file and read the XML data from it into the dataset
-            Dim fs As New FileStream(msDataFile, FileMode.Open)
+            fs = New FileStream(msDataFile, FileMode.Open)
             Dim r As New XmlTextReader(fs)
             ds.ReadXml(r)
             r.Close()
@@ -62,6 +63,8 @@ Public Class ApplicationData
             'this could happen if the file is corrupt or there is no data file to read yet.
             'A file could be corrupt if the power went out midwrite.
         Finally
+            ' A corrupt file throws before the Close above; the file must not stay open.
+            If Not IsNothing(fs) Then fs.Close()
         End Try
         Return ds
     End Function
@@ -260,9 +263,10 @@ Public Class ApplicationData
     Sub New()
         ds = New DataSet()
 
+        Dim fs As FileStream = Nothing
         Try
             'load the schema to facilitate editing and viewing of the database; throw exception in case of missing schema file
-            Dim fs As New FileStream(xsdApplicationData, FileMode.Open)
+            fs = New FileStream(xsdApplicationData, FileMode.Open)
             Dim r As New XmlTextReader(fs)
             ds.ReadXmlSchema(r)
             r.Close()
@@ -270,6 +274,8 @@ Public Class ApplicationData
         Catch exc As Exception
             Cursor.Current = Cursors.Default
             Throw New Exception("Can't find schema file '" + xsdApplicationData + "', please copy the file to this location and try again!", exc)
+        Finally
+            If Not IsNothing(fs) Then fs.Close()
         End Try
     End Sub
     Sub New(ByVal DataFilePath As String)

@@ -94,7 +94,7 @@ Module Common
         If idxEnd > idxStart Then
             sTmp = sFileName.Substring(idxStart, idxEnd - idxStart)
         Else
-            sTmp = sFileName
+            sTmp = sFileName.Substring(idxStart)
         End If
         Return sTmp
     End Function

@@ -239,13 +239,12 @@ Public Class MainForm
             sFontSize = RegistryGetValue(hHandle, "FontSize")
             sSortType = RegistryGetValue(hHandle, "SortType")
             sSortField = RegistryGetValue(hHandle, "SortField")
-            ' If CBool cannot convert a stored value, control goes to the Catch and the settings
-            ' read after it keep their defaults. Keep this order in mind when adding keys.
-            mbShowDate = CBool(RegistryGetValue(hHandle, "ShowDate"))
+            ' An empty or unreadable flag counts as False, so the settings after it are still read.
+            Boolean.TryParse(RegistryGetValue(hHandle, "ShowDate"), mbShowDate)
             sColWidth = RegistryGetValue(hHandle, "ColWidth")
             msArrayWidth = sColWidth.Split(":")
 
-            mbEnableSMS = CBool(RegistryGetValue(hHandle, "EnableSMS"))
+            Boolean.TryParse(RegistryGetValue(hHandle, "EnableSMS"), mbEnableSMS)
             msSelectedCat = RegistryGetValue(hHandle, "SelectedCategory")
             sExist = RegistryGetValue(hHandle, "FileLock")
 
@@ -523,7 +522,8 @@ Public Class MainForm
                         Dim noteRec As New NotesRecord(0, "", "", -1, DateAndTime.Now, 1)
                         Dim sArrLine() As String
                         Dim objValue As Object
-                        sArrLine = sFileBuffer.Split(",")
+                        ' Splits at the commas outside quotes, so a quoted field keeps its own commas.
+                        sArrLine = System.Text.RegularExpressions.Regex.Split(sFileBuffer, ",(?=(?:[^""]*""[^""]*"")*[^""]*$)")
                         Try
                             ' Columns are title, desc, date, category name and importance name,
                             ' the same order ExportToFile writes.
@@ -584,6 +584,8 @@ Public Class MainForm
             Catch ex As Exception
                 progressForm.Close()
                 MessageBox.Show("Error in importing the CSV file! " & ex.Message, "Error")
+            Finally
+                If Not IsNothing(sr) Then sr.Close()
             End Try
 
         End If
@@ -608,8 +610,8 @@ Public Class MainForm
             progressForm.LblResult.Text = ""
             progressForm.Show()
             Dim iCount As Integer
+            Dim sw As System.IO.StreamWriter = Nothing
             Try
-                Dim sw As System.IO.StreamWriter
                 sw = New System.IO.StreamWriter(sFilePath)
 
                 For Each drow As DataRow In ds.Tables(TableName).Rows
@@ -657,6 +659,8 @@ Public Class MainForm
             Catch ex As Exception
                 progressForm.Close()
                 MessageBox.Show("Error in writing the target file!")
+            Finally
+                If Not IsNothing(sw) Then sw.Close()
             End Try
         End If
     End Sub
@@ -741,7 +745,8 @@ Public Class MainForm
                         Dim drow As DataRow
                         Dim drows() As DataRow
                         Dim i As Integer
-                        drows = appData.DataSet().Tables(TableName).Select("category = " & CboCategory.SelectedValue)
+                        ' "Undefined" takes the same rows that PopulateListView shows under it.
+                        drows = appData.DataSet().Tables(TableName).Select(IIf(CboCategory.SelectedValue = -1, "IsNull(category, -1) = -1 or category < 0", "category = " & CboCategory.SelectedValue))
                         For i = 0 To drows.Length - 1
                             drow = drows(i)
                             drow.Delete()
@@ -817,8 +822,11 @@ Public Class MainForm
                     Try
                         If Not IsNothing(mInterceptor) Then
                             ' Removes the launcher registration, so matching messages no longer
-                            ' start or reach the application.
+                            ' start the application, and releases the interceptor, so they no
+                            ' longer reach it.
                             mInterceptor.DisableApplicationLauncher()
+                            mInterceptor.Dispose()
+                            mInterceptor = Nothing
                         End If
                     Catch ex2 As Microsoft.WindowsMobile.PocketOutlook.PocketOutlookException
                         MessageBox.Show(ex2.Message)
@@ -876,6 +884,8 @@ Public Class MainForm
         ' A saved value of -2 falls back to "All" (0).
         If scat = -2 Then scat = 0
         SelectCategory(CboCategory, scat)
+        ' Falls back to "All" when the category shown no longer exists.
+        If CboCategory.SelectedIndex < 0 Then CboCategory.SelectedIndex = 0
     End Sub
 #Region "View and message interception code"
     Private Sub ViewNote()
@@ -963,7 +973,7 @@ Public Class MainForm
                             If IsDate(Data(Ind)) = True Then noteRecord.DateAndTime = CDate(Data(Ind))
                         Case 3
                             If IsNumeric(Data(Ind)) Then
-                                If GetCategoryName(Data(Ind)) <> String.Empty Then noteRecord.Category = Val(Data(Ind))
+                                If GetCategoryName(Data(Ind)) <> "Undefined" Then noteRecord.Category = Val(Data(Ind))
                             Else
                                 noteRecord.Category = GetCategoryId(Data(Ind))
                             End If

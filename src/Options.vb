@@ -80,6 +80,7 @@ Public Class Options
          res = RegistrySetValue(RegHandle, "SortField", SortField)
          res = RegistrySetValue(RegHandle, "ShowDate", ShowDate)
          res = RegistrySetValue(RegHandle, "EnableSMS", EnableSMS)
+         RegistryCloseKey(RegHandle)
 
          Me.DialogResult = DialogResult.OK
       Catch ex As Exception
@@ -89,7 +90,7 @@ Public Class Options
 
    End Sub
 
-   Private Sub mnuCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCancel.Click, mnuMenu.Click
+   Private Sub mnuCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCancel.Click
       Me.DialogResult = DialogResult.Cancel
    End Sub
 

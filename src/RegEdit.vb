@@ -105,7 +105,8 @@ ByVal samDesired As Integer, ByRef phkResult As Integer) As Integer
 
         Dim sb As StringBuilder = New StringBuilder(255)
         Dim lType As Integer = 0
-        Dim lSize As Integer = 255
+        ' The size is given in bytes, two for each character of the buffer.
+        Dim lSize As Integer = sb.Capacity * 2
         Dim sRetVal As String = String.Empty
 
         Try

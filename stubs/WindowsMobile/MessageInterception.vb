@@ -73,9 +73,15 @@ Namespace Microsoft.WindowsMobile.PocketOutlook.MessageInterception
             StartListening(applicationId)
         End Sub
 
+        ''' <summary>
+        ''' Removes the registration only: this interceptor listens on until it is disposed.
+        ''' </summary>
         Public Sub DisableApplicationLauncher()
-            If mTimer IsNot Nothing Then mTimer.Stop()
             File.Delete(LauncherFile(msApplicationId))
+        End Sub
+
+        Public Sub Dispose()
+            If mTimer IsNot Nothing Then mTimer.Stop()
         End Sub
 
         Private Shared Function LauncherFile(ByVal applicationId As String) As String

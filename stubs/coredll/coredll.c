@@ -129,6 +129,8 @@ int RegCloseKey(int handle)
     return key_path(handle) ? ERROR_SUCCESS : ERROR_INVALID_HANDLE;
 }
 
+/* size counts the bytes of a UTF-16 buffer on the phone; here the buffer holds 8-bit text, so each
+ * byte of the value is counted as one UTF-16 character of two bytes. */
 int RegQueryValueEx(int handle, const char *name, const char *reserved, int *type, char *data, int *size)
 {
     char value[MAX_LINE];
@@ -137,12 +139,13 @@ int RegQueryValueEx(int handle, const char *name, const char *reserved, int *typ
     if (!key) return ERROR_INVALID_HANDLE;
     if (!registry_read(key, name ? name : "", value, sizeof value)) return ERROR_FILE_NOT_FOUND;
     *type = REG_SZ;
-    int needed = (int)strlen(value) + 1;
+    int length = (int)strlen(value) + 1;
+    int needed = length * 2;
     if (!data || *size < needed) {
         *size = needed;
         return ERROR_MORE_DATA;
     }
-    memcpy(data, value, needed);
+    memcpy(data, value, length);
     *size = needed;
     return ERROR_SUCCESS;
 }

@@ -11,7 +11,7 @@ Public Class FileTests
                 Dim csv As String = Path.Combine(Home, "old.csv")
                 File.WriteAllText(csv,
                     """Call Ann"",""About the party"",""2026-12-01 10:00:00"",""Home"",""High""" & vbLf &
-                    """Gym"",""Leg day"",""2026-12-02 08:00:00"",""Sports"",""Low""" & vbLf &
+                    """Gym, pool"",""Leg day, then swim"",""2026-12-02 08:00:00"",""Sports"",""Low""" & vbLf &
                     """Plan"",""step one" & vbLf & "step two"",""2026-12-03 09:00:00"",""Home"",""Normal""" & vbLf)
                 Dim main As MainForm = StartProgram()
                 Answer(Of FrmFileDialog)(
@@ -23,10 +23,10 @@ Public Class FileTests
                 main.mnuImport.PerformClick()
 
                 Assert.Equal("3 records imported successfully!", Application.OpenForms.OfType(Of Progress).Single().LblResult.Text)
-                Assert.Equal({"Call Ann", "Gym", "Milk", "Plan"}, Titles(main))
+                Assert.Equal({"Call Ann", "Gym, pool", "Milk", "Plan"}, Titles(main))
                 Dim rows As DataRow() = StoredNotes()
                 Assert.Equal({"About the party", "1", "2", "1"}, {rows(1)("desc"), rows(1)("category").ToString(), rows(1)("importance").ToString(), CDate(rows(1)("datetime")).Day.ToString()})
-                Assert.Equal({"-1", "0"}, {rows(2)("category").ToString(), rows(2)("importance").ToString()})
+                Assert.Equal({"Leg day, then swim", "-1", "0"}, {rows(2)("desc"), rows(2)("category").ToString(), rows(2)("importance").ToString()})
                 Assert.Equal("step one" & vbCrLf & "step two", rows(3)("desc"))
             End Sub)
     End Sub

@@ -140,15 +140,6 @@ Friend Module Harness
     End Sub
 
     ''' <summary>
-    ''' InitializeReg reads the settings after ShowDate and EnableSMS only once Options has saved
-    ''' those two (CBool of an empty value ends the reading).
-    ''' </summary>
-    Friend Sub OptionsSavedOnce()
-        WriteSetting("ShowDate", "False")
-        WriteSetting("EnableSMS", "False")
-    End Sub
-
-    ''' <summary>
     ''' The notes that the data file holds now.
     ''' </summary>
     Friend Function StoredNotes() As DataRow()

@@ -97,6 +97,8 @@ Public Class LicenceTests
                 main.MnuHelp.PerformClick()
                 Answer(Of Options)(
                     Sub(o)
+                        o.mnuMenu.PerformClick()
+                        Assert.Equal(DialogResult.None, o.DialogResult)
                         o.MenuItem2.PerformClick()
                         o.mnuCancel.PerformClick()
                     End Sub)

@@ -30,6 +30,22 @@ Public Class NoteTests
     End Sub
 
     <Fact>
+    Public Sub AddAfterAStartOnAHalfWrittenDataFileSavesTheNote()
+        ' The data file was cut off in the middle of a note, as when the power fails while it is written.
+        OnPhone(Categories & "<ApplicationData><key>1</key><title>Mi",
+            Sub()
+                Dim main As MainForm = StartProgram()
+                Answer(Of EditForm)(
+                    Sub(d)
+                        d.txtTitle.Text = "Tea"
+                        d.mnuSave.PerformClick()
+                    End Sub)
+                main.mnuAdd.PerformClick()
+                Assert.Equal({"Tea"}, StoredNotes().Select(Function(r) r("title")))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CancelledAddSavesNothing()
         OnPhone(Categories & Note(1, "Milk", 1),
             Sub()

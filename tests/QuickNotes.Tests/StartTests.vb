@@ -8,10 +8,9 @@ Public Class StartTests
     Public Sub StartListsTheNotesOfTheDataFileThatTheRegistryNamesAndClaimsTheLock()
         OnPhone(Nothing,
             Sub()
-                Dim other As String = Path.Combine(Home, "Elsewhere.xml")
+                Dim other As String = Path.Combine(Home, "Elsewhere in a folder whose path is longer than a hundred and twenty-eight characters.xml")
                 File.WriteAllText(other, "<MyNotes>" & Cat(1, "Home") & Note(1, "Milk", 1) & Note(2, "Bills") & "</MyNotes>")
                 WriteSetting("DataFilePath", other)
-                OptionsSavedOnce()
                 WriteSetting("FileLock", "desktop")
                 AnswerMessage(DialogResult.OK)
 
@@ -28,7 +27,6 @@ Public Class StartTests
     Public Sub ExitWritesTheSettingsThatTheNextStartReads()
         OnPhone(Cat(1, "Home") & Cat(2, "Work") & Note(1, "Milk", 1) & Note(2, "Report", 2),
             Sub()
-                OptionsSavedOnce()
                 Dim main As MainForm = StartProgram()
                 main.CboCategory.SelectedIndex = 2
                 main.mnuMenuExit.PerformClick()

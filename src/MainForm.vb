@@ -504,7 +504,7 @@ Public Class MainForm
             progressForm.LblResult.Text = ""
             progressForm.Show()
 
-            Dim sr As System.IO.StreamReader
+            Dim sr As System.IO.StreamReader = Nothing
             Dim sLine, sFileBuffer As String
             Dim iVar As Integer
             Try

@@ -329,7 +329,7 @@ Module Common
 
         ' Get the current hWnd of the current control, set the mode
         Try
-            Dim _result As Integer = SendMessage(GetFocus(), EM_SETINPUTMODE, 0, 3)
+            Dim _result As Integer = SendMessage(GetFocus(), EM_SETINPUTMODE, 0, EIM_TEXT)
             Return _result
         Catch ex As Exception
             MessageBox.Show("Could not set text mode!")
@@ -343,7 +343,7 @@ Module Common
         ' Get the current hWnd of the current control, set the mode
         Try
 
-            Dim _result As Integer = SendMessage(GetFocus(), EM_SETINPUTMODE, 0, 2)
+            Dim _result As Integer = SendMessage(GetFocus(), EM_SETINPUTMODE, 0, EIM_NUMBERS)
             Return _result
         Catch ex As Exception
             MessageBox.Show("Could not set number mode!")

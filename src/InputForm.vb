@@ -92,7 +92,7 @@ Public Class InputForm
                 If Me.ChkFormat.Checked = True Then
                     ' The field order is Title, Desc, date, Category, Importance, separated by "|"
                     ' after the "[quicknote]" tag.
-                    SendText = "[quicknote]" & NoteRecord.Title & "|" & NoteRecord.Desc & "|" & CDate(NoteRecord.DateAndTime) & "|" & NoteRecord.Category & "|" & NoteRecord.Importance & "!!"
+                    SendText = C_SMSKeyword & NoteRecord.Title & "|" & NoteRecord.Desc & "|" & CDate(NoteRecord.DateAndTime) & "|" & NoteRecord.Category & "|" & NoteRecord.Importance & "!!"
                 Else 'Regular text
                     SendText = NoteRecord.Title & ": " & NoteRecord.Desc
                 End If

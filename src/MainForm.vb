@@ -104,7 +104,7 @@ Public Class MainForm
                     If IsDBNull(drow("importance")) Then
                         ' A null importance shows image 1, the same default importance that new
                         ' notes get.
-                        li.ImageIndex = 1
+                        li.ImageIndex = Priority.Normal
                     Else
                         li.ImageIndex = CType(drow("importance"), Integer)
                     End If
@@ -252,7 +252,7 @@ Public Class MainForm
         Finally
             ' Runs in Finally so every setting is forced into range even when the registry read
             ' failed. Font size must be 1 to 3, otherwise Medium stays.
-            If (Val(sFontSize) <= 3 And Val(sFontSize) >= 1) Then
+            If (Val(sFontSize) <= FontSize.Large And Val(sFontSize) >= FontSize.Small) Then
                 miFontSize = Val(sFontSize)
             End If
 
@@ -264,7 +264,7 @@ Public Class MainForm
                 msSortField = sSortField
             End If
 
-            If Val(sSortType) > 2 Or Val(sSortType) < 1 Then
+            If Val(sSortType) > SortType.Desc Or Val(sSortType) < SortType.Asc Then
                 miSortType = SortType.Asc
             Else
                 miSortType = Val(sSortType)
@@ -274,8 +274,8 @@ Public Class MainForm
         If mbEnableSMS = True Then
             ' Once the launcher has been registered from Options, later starts only reconnect to
             ' that registration by its application ID to get the event again.
-            If Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageInterceptor.IsApplicationLauncherEnabled("WeltaDor.QuickNotes") Then
-                mInterceptor = New Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageInterceptor("WeltaDor.QuickNotes")
+            If Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageInterceptor.IsApplicationLauncherEnabled(C_RuleName) Then
+                mInterceptor = New Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageInterceptor(C_RuleName)
                 'This event will be fired when an SMS message is received that satisfies the MessageCondition criteria
                 AddHandler mInterceptor.MessageReceived, New Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageInterceptorEventHandler(AddressOf mInterceptor_MessageReceived)
             End If
@@ -380,7 +380,7 @@ Public Class MainForm
             Else
                 frmEdit.CboCategory.SelectedIndex = 0
             End If
-            frmEdit.CboImportance.SelectedIndex = 1
+            frmEdit.CboImportance.SelectedIndex = Priority.Normal
         End If
         If sType = "Add" Or sType = "Duplicate" Then
             frmEdit.Text = "Add"
@@ -519,7 +519,7 @@ Public Class MainForm
                         sFileBuffer = sFileBuffer & sLine
                         ' Defaults for fields the line does not supply are category -1
                         ' (Undefined), the current time and importance 1.
-                        Dim noteRec As New NotesRecord(0, "", "", -1, DateAndTime.Now, 1)
+                        Dim noteRec As New NotesRecord(0, "", "", -1, DateAndTime.Now, Priority.Normal)
                         Dim sArrLine() As String
                         Dim objValue As Object
                         ' Splits at the commas outside quotes, so a quoted field keeps its own commas.
@@ -806,9 +806,9 @@ Public Class MainForm
 
                         ' Matches any message whose body contains "[quicknote]", ignoring case.
                         ' ProcessMessage relies on the same tag to find the note text.
-                        mInterceptor.MessageCondition = New Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageCondition(Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageProperty.Body, Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessagePropertyComparisonType.Contains, "[quicknote]", False)
+                        mInterceptor.MessageCondition = New Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageCondition(Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageProperty.Body, Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessagePropertyComparisonType.Contains, C_SMSKeyword, False)
                         'It will open the application if the message intercepted is SMS
-                        mInterceptor.EnableApplicationLauncher("WeltaDor.QuickNotes")
+                        mInterceptor.EnableApplicationLauncher(C_RuleName)
                         'This event will be fired when an SMS message is received that satisfies the MessageCondition criteria
                         AddHandler mInterceptor.MessageReceived, New Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageInterceptorEventHandler(AddressOf mInterceptor_MessageReceived)
                     Catch ex2 As Microsoft.WindowsMobile.PocketOutlook.PocketOutlookException
@@ -951,11 +951,11 @@ Public Class MainForm
         Try
             'To convert the intercepted message into Notes format
             sNote = sMessageStr.Substring(InStr(sMessageStr, _
-                             "[quicknote]", CompareMethod.Text) + Len("[quicknote]") - 1).Trim()
+                             C_SMSKeyword, CompareMethod.Text) + Len(C_SMSKeyword) - 1).Trim()
             ' The note text ends at "!!". If the message has no "!!", IndexOf returns -1 and
             ' Substring throws, so the outer Catch drops the message and no note is created.
             sNote = sNote.Substring(0, sNote.IndexOf("!!"))
-            noteRecord = New NotesRecord(0, "", "", -1, DateAndTime.Now, 1)
+            noteRecord = New NotesRecord(0, "", "", -1, DateAndTime.Now, Priority.Normal)
             ' Fields are separated by "|" in the order title|desc|date|category|importance, and
             ' any field may be wrapped in double quotes. For example, "[quicknote]Milk|Buy two!!"
             ' gives Title "Milk" and Desc "Buy two", and the other fields keep their defaults.

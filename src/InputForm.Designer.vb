@@ -9,7 +9,7 @@ Partial Class InputForm
     Friend WithEvents LblMessage As System.Windows.Forms.Label
     Friend WithEvents TxtInput As System.Windows.Forms.TextBox
     Friend WithEvents mnuDone As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuMenu As System.Windows.Forms.MenuItem
     Friend WithEvents mnuAdd As System.Windows.Forms.MenuItem
     Friend WithEvents mnuClose As System.Windows.Forms.MenuItem
     Friend WithEvents ChkFormat As System.Windows.Forms.CheckBox
@@ -19,7 +19,7 @@ Partial Class InputForm
     Private Sub InitializeComponent()
         Me.MainMenu1 = New System.Windows.Forms.MainMenu
         Me.mnuDone = New System.Windows.Forms.MenuItem
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem
+        Me.mnuMenu = New System.Windows.Forms.MenuItem
         Me.mnuAdd = New System.Windows.Forms.MenuItem
         Me.mnuClose = New System.Windows.Forms.MenuItem
         Me.LblMessage = New System.Windows.Forms.Label
@@ -30,17 +30,17 @@ Partial Class InputForm
         'MainMenu1
         '
         Me.MainMenu1.MenuItems.Add(Me.mnuDone)
-        Me.MainMenu1.MenuItems.Add(Me.MenuItem1)
+        Me.MainMenu1.MenuItems.Add(Me.mnuMenu)
         '
         'mnuDone
         '
         Me.mnuDone.Text = "Send"
         '
-        'MenuItem1
+        'mnuMenu
         '
-        Me.MenuItem1.MenuItems.Add(Me.mnuAdd)
-        Me.MenuItem1.MenuItems.Add(Me.mnuClose)
-        Me.MenuItem1.Text = "Menu"
+        Me.mnuMenu.MenuItems.Add(Me.mnuAdd)
+        Me.mnuMenu.MenuItems.Add(Me.mnuClose)
+        Me.mnuMenu.Text = "Menu"
         '
         'mnuAdd
         '

@@ -7,8 +7,8 @@ Partial Class MainForm
     End Sub
 
     Friend WithEvents lvwNotes As System.Windows.Forms.ListView
-    Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
-    Friend WithEvents mnuMenuView As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuQuickNotes As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuMenuEdit As System.Windows.Forms.MenuItem
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
     Friend WithEvents MnuRefresh As System.Windows.Forms.MenuItem
     Friend WithEvents CboCategory As System.Windows.Forms.ComboBox
@@ -27,7 +27,7 @@ Partial Class MainForm
     Friend WithEvents mnuSendTextMessage As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAbout As System.Windows.Forms.MenuItem
     Friend WithEvents mnuImport As System.Windows.Forms.MenuItem
     Friend WithEvents mnuExport As System.Windows.Forms.MenuItem
     Friend WithEvents mnuDeleteSelected As System.Windows.Forms.MenuItem
@@ -45,7 +45,7 @@ Partial Class MainForm
         Me.MainMenu1 = New System.Windows.Forms.MainMenu
         Me.mnuAdd = New System.Windows.Forms.MenuItem
         Me.MnuMenu = New System.Windows.Forms.MenuItem
-        Me.mnuMenuView = New System.Windows.Forms.MenuItem
+        Me.mnuMenuEdit = New System.Windows.Forms.MenuItem
         Me.mnuMenuDuplicate = New System.Windows.Forms.MenuItem
         Me.mnuMenuDelete = New System.Windows.Forms.MenuItem
         Me.mnuDeleteSelected = New System.Windows.Forms.MenuItem
@@ -53,14 +53,14 @@ Partial Class MainForm
         Me.MenuItem3 = New System.Windows.Forms.MenuItem
         Me.mnuCategories = New System.Windows.Forms.MenuItem
         Me.mnuOptions = New System.Windows.Forms.MenuItem
-        Me.MenuItem5 = New System.Windows.Forms.MenuItem
+        Me.mnuQuickNotes = New System.Windows.Forms.MenuItem
         Me.mnuImport = New System.Windows.Forms.MenuItem
         Me.mnuExport = New System.Windows.Forms.MenuItem
         Me.MenuItem6 = New System.Windows.Forms.MenuItem
         Me.mnuSendTextMessage = New System.Windows.Forms.MenuItem
         Me.MenuItem8 = New System.Windows.Forms.MenuItem
         Me.MnuHelp = New System.Windows.Forms.MenuItem
-        Me.MenuItem2 = New System.Windows.Forms.MenuItem
+        Me.mnuAbout = New System.Windows.Forms.MenuItem
         Me.MenuItem4 = New System.Windows.Forms.MenuItem
         Me.mnuMenuExit = New System.Windows.Forms.MenuItem
         Me.lvwNotes = New System.Windows.Forms.ListView
@@ -84,7 +84,7 @@ Partial Class MainForm
         '
         'MnuMenu
         '
-        Me.MnuMenu.MenuItems.Add(Me.mnuMenuView)
+        Me.MnuMenu.MenuItems.Add(Me.mnuMenuEdit)
         Me.MnuMenu.MenuItems.Add(Me.mnuMenuDuplicate)
         Me.MnuMenu.MenuItems.Add(Me.mnuMenuDelete)
         Me.MnuMenu.MenuItems.Add(Me.MenuItem3)
@@ -92,14 +92,14 @@ Partial Class MainForm
         Me.MnuMenu.MenuItems.Add(Me.MenuItem1)
         Me.MnuMenu.MenuItems.Add(Me.mnuCategories)
         Me.MnuMenu.MenuItems.Add(Me.mnuOptions)
-        Me.MnuMenu.MenuItems.Add(Me.MenuItem5)
+        Me.MnuMenu.MenuItems.Add(Me.mnuQuickNotes)
         Me.MnuMenu.MenuItems.Add(Me.MenuItem4)
         Me.MnuMenu.MenuItems.Add(Me.mnuMenuExit)
         Me.MnuMenu.Text = "Menu"
         '
-        'mnuMenuView
+        'mnuMenuEdit
         '
-        Me.mnuMenuView.Text = "Edit"
+        Me.mnuMenuEdit.Text = "Edit"
         '
         'mnuMenuDuplicate
         '
@@ -131,16 +131,16 @@ Partial Class MainForm
         '
         Me.mnuOptions.Text = "Options..."
         '
-        'MenuItem5
+        'mnuQuickNotes
         '
-        Me.MenuItem5.MenuItems.Add(Me.mnuImport)
-        Me.MenuItem5.MenuItems.Add(Me.mnuExport)
-        Me.MenuItem5.MenuItems.Add(Me.MenuItem6)
-        Me.MenuItem5.MenuItems.Add(Me.mnuSendTextMessage)
-        Me.MenuItem5.MenuItems.Add(Me.MenuItem8)
-        Me.MenuItem5.MenuItems.Add(Me.MnuHelp)
-        Me.MenuItem5.MenuItems.Add(Me.MenuItem2)
-        Me.MenuItem5.Text = "QuickNotes"
+        Me.mnuQuickNotes.MenuItems.Add(Me.mnuImport)
+        Me.mnuQuickNotes.MenuItems.Add(Me.mnuExport)
+        Me.mnuQuickNotes.MenuItems.Add(Me.MenuItem6)
+        Me.mnuQuickNotes.MenuItems.Add(Me.mnuSendTextMessage)
+        Me.mnuQuickNotes.MenuItems.Add(Me.MenuItem8)
+        Me.mnuQuickNotes.MenuItems.Add(Me.MnuHelp)
+        Me.mnuQuickNotes.MenuItems.Add(Me.mnuAbout)
+        Me.mnuQuickNotes.Text = "QuickNotes"
         '
         'mnuImport
         '
@@ -166,9 +166,9 @@ Partial Class MainForm
         '
         Me.MnuHelp.Text = "Help"
         '
-        'MenuItem2
+        'mnuAbout
         '
-        Me.MenuItem2.Text = "About"
+        Me.mnuAbout.Text = "About"
         '
         'MenuItem4
         '

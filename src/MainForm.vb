@@ -48,7 +48,7 @@ Public Class MainForm
         AddRecord("Add")
     End Sub
 
-    Private Sub mnuMenuView_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMenuView.Click
+    Private Sub mnuMenuEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMenuEdit.Click
         AddRecord("Edit")
     End Sub
 #End Region
@@ -477,7 +477,7 @@ Public Class MainForm
         Next
     End Sub
 
-    Private Sub MenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
+    Private Sub mnuAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
         'show some info
         Dim aboutForm As New About(Me)
         Try
@@ -577,7 +577,7 @@ Public Class MainForm
                 appData.SaveFile()
                 PopulateListView(False)
                 progressForm.LblMessage.Text = "New records populated in the list!"
-                progressForm.MenuItem1.Enabled = True
+                progressForm.mnuDone.Enabled = True
             Catch ex2 As System.IO.IOException
                 progressForm.Close()
                 MessageBox.Show("Error in opening/reading the file! " & "Please make sure the file is not corrupt!" & ex2.Message, "Error")
@@ -655,7 +655,7 @@ Public Class MainForm
                 Next
                 sw.Close()
                 progressForm.LblResult.Text = iCount & " records exported sucessfully!"
-                progressForm.MenuItem1.Enabled = True
+                progressForm.mnuDone.Enabled = True
             Catch ex As Exception
                 progressForm.Close()
                 MessageBox.Show("Error in writing the target file!")
@@ -1031,7 +1031,7 @@ Public Class MainForm
         Dim mEnable As Boolean = False
         Try
             If lvwNotes.Items.Count > 0 Then mEnable = True
-            mnuMenuView.Enabled = mEnable
+            mnuMenuEdit.Enabled = mEnable
             mnuMenuDuplicate.Enabled = mEnable
             mnuMenuDelete.Enabled = mEnable
             mnuSendTextMessage.Enabled = mEnable

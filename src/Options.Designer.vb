@@ -23,7 +23,7 @@ Partial Class Options
     Friend WithEvents CboSortType As System.Windows.Forms.ComboBox
     Friend WithEvents ChkShowDate As System.Windows.Forms.CheckBox
     Friend WithEvents ChkEnableSMS As System.Windows.Forms.CheckBox
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.MenuItem
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -33,7 +33,7 @@ Partial Class Options
         Me.mnuDone = New System.Windows.Forms.MenuItem
         Me.mnuMenu = New System.Windows.Forms.MenuItem
         Me.mnuCancel = New System.Windows.Forms.MenuItem
-        Me.MenuItem2 = New System.Windows.Forms.MenuItem
+        Me.mnuHelp = New System.Windows.Forms.MenuItem
         Me.Label1 = New System.Windows.Forms.Label
         Me.Panel1 = New System.Windows.Forms.Panel
         Me.Label2 = New System.Windows.Forms.Label
@@ -59,16 +59,16 @@ Partial Class Options
         'mnuMenu
         '
         Me.mnuMenu.MenuItems.Add(Me.mnuCancel)
-        Me.mnuMenu.MenuItems.Add(Me.MenuItem2)
+        Me.mnuMenu.MenuItems.Add(Me.mnuHelp)
         Me.mnuMenu.Text = "Menu"
         '
         'mnuCancel
         '
         Me.mnuCancel.Text = "Cancel"
         '
-        'MenuItem2
+        'mnuHelp
         '
-        Me.MenuItem2.Text = "Help"
+        Me.mnuHelp.Text = "Help"
         '
         'Label1
         '

@@ -103,7 +103,7 @@ Public Class Options
       End If
    End Sub
 
-   Private Sub CboFont_GotFocus1(ByVal sender As Object, ByVal e As System.EventArgs) Handles CboFont.GotFocus
+   Private Sub CboFont_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CboFont.GotFocus
       AdjustScroll(0)
    End Sub
 
@@ -111,7 +111,7 @@ Public Class Options
       AdjustScroll(1)
    End Sub
 
-   Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
+   Private Sub mnuHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelp.Click
       ExecuteApp(AppPath & "\options.html")
    End Sub
 End Class

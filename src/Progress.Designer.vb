@@ -10,26 +10,26 @@ Partial Class Progress
     Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
     Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
     Friend WithEvents LblMessage As System.Windows.Forms.Label
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDone As System.Windows.Forms.MenuItem
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     Private Sub InitializeComponent()
         Me.MainMenu1 = New System.Windows.Forms.MainMenu
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem
+        Me.mnuDone = New System.Windows.Forms.MenuItem
         Me.ProgressBar1 = New System.Windows.Forms.ProgressBar
         Me.LblMessage = New System.Windows.Forms.Label
         Me.LblResult = New System.Windows.Forms.Label
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.Add(Me.MenuItem1)
+        Me.MainMenu1.MenuItems.Add(Me.mnuDone)
         '
-        'MenuItem1
+        'mnuDone
         '
-        Me.MenuItem1.Enabled = False
-        Me.MenuItem1.Text = "Done"
+        Me.mnuDone.Enabled = False
+        Me.mnuDone.Text = "Done"
         '
         'ProgressBar1
         '

@@ -8,7 +8,7 @@ Public Class Progress
 
     End Sub
 
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+    Private Sub mnuDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDone.Click
         ' Done starts disabled in the designer.
         Me.Close()
     End Sub

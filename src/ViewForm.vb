@@ -71,7 +71,7 @@ Partial Public Class ViewForm
     ''' Runs once. It shows the description 250 ms after RefreshDescription hid it, then stops
     ''' itself.
     ''' </summary>
-    Private Sub Timer1_Tick_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         txtDesc.Visible = True
         txtDesc.Focus()
         Me.Refresh()

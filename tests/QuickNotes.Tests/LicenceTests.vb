@@ -99,7 +99,7 @@ Public Class LicenceTests
                     Sub(o)
                         o.mnuMenu.PerformClick()
                         Assert.Equal(DialogResult.None, o.DialogResult)
-                        o.MenuItem2.PerformClick()
+                        o.mnuHelp.PerformClick()
                         o.mnuCancel.PerformClick()
                     End Sub)
                 main.mnuOptions.PerformClick()

@@ -74,7 +74,7 @@ Public Class NoteTests
                         d.CboImportance.SelectedIndex = Priority.Low
                         d.mnuSave.PerformClick()
                     End Sub)
-                main.mnuMenuView.PerformClick()
+                main.mnuMenuEdit.PerformClick()
 
                 Assert.Equal({"Oat milk", "Report"}, Titles(main))
                 Assert.Equal(Priority.Low, main.lvwNotes.Items(0).ImageIndex)
@@ -96,7 +96,7 @@ Public Class NoteTests
                         d.CboCategory.SelectedIndex = 1
                         d.mnuSave.PerformClick()
                     End Sub)
-                main.mnuMenuView.PerformClick()
+                main.mnuMenuEdit.PerformClick()
                 Assert.Equal({"Bread"}, Titles(main))
                 Assert.Equal(2, StoredNotes()(0)("category"))
             End Sub)

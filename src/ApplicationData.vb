@@ -242,7 +242,7 @@ Public Class ApplicationData
             Return (False)
         End Try
     End Function
-    Public Function SaveFile(ByVal xmlFile As String) As Object
+    Public Function SaveFile(ByVal xmlFile As String) As Boolean
         Try
             ds.WriteXml(xmlFile)
             Return (True)
@@ -253,7 +253,6 @@ Public Class ApplicationData
     End Function
 
     Public Function SaveFile() As Boolean
-        ' The Object result of the overload is converted to Boolean.
         SaveFile = SaveFile(msDataFile)
     End Function
     ''' <summary>

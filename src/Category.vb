@@ -27,8 +27,8 @@ Partial Public Class Category
 
         Me.ParentForm = ParentForm
 
-        Dim lHeight As Object = Screen.PrimaryScreen.WorkingArea.Height
-        Dim lWidth As Object = Screen.PrimaryScreen.WorkingArea.Width
+        Dim lHeight As Integer = Screen.PrimaryScreen.WorkingArea.Height
+        Dim lWidth As Integer = Screen.PrimaryScreen.WorkingArea.Width
 
         ' Fit to the screen: a width of 240 gives a 238 list and a 213 name column.
         Me.ListCategories.Width = lWidth - 2
@@ -72,7 +72,7 @@ Partial Public Class Category
 
 
     Private Sub PopulateCategory()
-        Dim Ds As New DataSet
+        Dim Ds As DataSet
         Dim Dr As DataRow
         Dim Item As ListViewItem
 

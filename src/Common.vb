@@ -287,23 +287,21 @@ Module Common
         Dim ptrBuf As IntPtr
         Dim sExt As SHELLEXECUTEINFO
         Dim mybuffer() As Byte
-        Dim s As String
 
-        s = sAppPath
         'Allocate memory for the file name
-        bufferSize = (s.Length * 2) + 2
+        bufferSize = (sAppPath.Length * 2) + 2
         ptrBuf = LocalAlloc(LMEM_ZEROINIT, bufferSize)
 
         Try
             'Convert the file name to a byte array
-            mybuffer = System.Text.Encoding.Unicode.GetBytes(s)
+            mybuffer = System.Text.Encoding.Unicode.GetBytes(sAppPath)
             'Copy array into unmanaged memory
             Marshal.Copy(mybuffer, 0, ptrBuf, bufferSize - 2)
 
             'Initialize the stucture and set parameters
-            sExt.cbSize = Convert.ToUInt32(60)
-            sExt.dwHotKey = Convert.ToUInt32(0)
-            sExt.fMask = Convert.ToUInt32(0)
+            sExt.cbSize = 60
+            sExt.dwHotKey = 0
+            sExt.fMask = 0
             sExt.hIcon = IntPtr.Zero
             sExt.hInstApp = IntPtr.Zero
             sExt.hProcess = IntPtr.Zero
@@ -329,8 +327,7 @@ Module Common
 
         ' Get the current hWnd of the current control, set the mode
         Try
-            Dim _result As Integer = SendMessage(GetFocus(), EM_SETINPUTMODE, 0, EIM_TEXT)
-            Return _result
+            Return SendMessage(GetFocus(), EM_SETINPUTMODE, 0, EIM_TEXT)
         Catch ex As Exception
             MessageBox.Show("Could not set text mode!")
             Return -1
@@ -342,9 +339,7 @@ Module Common
 
         ' Get the current hWnd of the current control, set the mode
         Try
-
-            Dim _result As Integer = SendMessage(GetFocus(), EM_SETINPUTMODE, 0, EIM_NUMBERS)
-            Return _result
+            Return SendMessage(GetFocus(), EM_SETINPUTMODE, 0, EIM_NUMBERS)
         Catch ex As Exception
             MessageBox.Show("Could not set number mode!")
             Return -1

@@ -20,13 +20,12 @@ Public Class InputForm
         Me.ParentForm = ParentForm
         'Resize yourself?
 
-        Dim Height As Object = Screen.PrimaryScreen.WorkingArea.Height
-        Dim Width As Object = Screen.PrimaryScreen.WorkingArea.Width
+        Dim iWidth As Integer = Screen.PrimaryScreen.WorkingArea.Width
         ' Fits the controls to the screen's working area, less 10 pixels. For example, a width of
         ' 240 gives controls 230 wide.
-        Me.LblMessage.Width = Width - 10
-        Me.TxtInput.Width = Width - 10
-        Me.LblCheckMessage.Width = Width - 10
+        Me.LblMessage.Width = iWidth - 10
+        Me.TxtInput.Width = iWidth - 10
+        Me.LblCheckMessage.Width = iWidth - 10
 
     End Sub
 
@@ -92,7 +91,7 @@ Public Class InputForm
                 If Me.ChkFormat.Checked = True Then
                     ' The field order is Title, Desc, date, Category, Importance, separated by "|"
                     ' after the "[quicknote]" tag.
-                    SendText = C_SMSKeyword & NoteRecord.Title & "|" & NoteRecord.Desc & "|" & CDate(NoteRecord.DateAndTime) & "|" & NoteRecord.Category & "|" & NoteRecord.Importance & "!!"
+                    SendText = C_SMSKeyword & NoteRecord.Title & "|" & NoteRecord.Desc & "|" & NoteRecord.DateAndTime & "|" & NoteRecord.Category & "|" & NoteRecord.Importance & "!!"
                 Else 'Regular text
                     SendText = NoteRecord.Title & ": " & NoteRecord.Desc
                 End If

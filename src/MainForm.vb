@@ -7,14 +7,14 @@ Public Class MainForm
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
-        Dim iMaxHeight As Object = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height()
-        Dim iMaxWidth As Object = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width()
-        lvwNotes.Width() = iMaxWidth
-        lvwNotes.Height() = iMaxHeight - lvwNotes.Top()
+        Dim iMaxHeight As Integer = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height
+        Dim iMaxWidth As Integer = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width
+        lvwNotes.Width = iMaxWidth
+        lvwNotes.Height = iMaxHeight - lvwNotes.Top
         ' Leaves 25 pixels of the list beside the title column. The key and date columns have zero
         ' width.
-        lvwNotes.Columns(0).Width = lvwNotes.Width() - 25
-        CboCategory.Width() = iMaxWidth
+        lvwNotes.Columns(0).Width = lvwNotes.Width - 25
+        CboCategory.Width = iMaxWidth
         'Add any initialization after the InitializeComponent() call
     End Sub
 #End Region
@@ -68,7 +68,7 @@ Public Class MainForm
 #Region " Form populationg code"
 
     Private Sub PopulateListView(ByVal bOpenDataFile As Boolean)
-        Dim ds As New DataSet
+        Dim ds As DataSet
         If bOpenDataFile Then
             If GetData() = False Then Exit Sub
         End If
@@ -126,7 +126,7 @@ Public Class MainForm
     End Sub
 
     Private Sub PopulateCategory(ByRef CboBox As ComboBox, ByVal bAddDefault As Boolean)
-        Dim ds As New DataSet
+        Dim ds As DataSet
         Try
             ds = appData.DataSet()
             If ds.Tables.Contains(CatTable) Then
@@ -134,13 +134,13 @@ Public Class MainForm
                 Dim objColl As New ArrayList
                 ' "All" (value 0) is added only for the main filter. The edit form's combo starts
                 ' with the first real category.
-                If bAddDefault Then objColl.Add(New ComboItem(CType(0, String), "All"))
+                If bAddDefault Then objColl.Add(New ComboItem("0", "All"))
                 For Each drow In ds.Tables(CatTable).Select("id > 0", "Name Asc")
                     objColl.Add(New ComboItem(CType(drow("id"), String), CType(drow("name"), String)))
                 Next
                 ' "Undefined" (-1) is always the last entry. PopulateListView treats -1 as a null
                 ' or negative category.
-                objColl.Add(New ComboItem(CType(-1, String), "Undefined"))
+                objColl.Add(New ComboItem("-1", "Undefined"))
 
                 ' Rebinding raises SelectedIndexChanged. The flag keeps that handler from filling
                 ' the list while the combo is half built.
@@ -171,20 +171,19 @@ Public Class MainForm
     Private Sub MainForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         '' write to the Registry
         Dim hHandle As Integer = 0
-        Dim bVal As Boolean
         Try
             hHandle = RegistryOpenKey(RegSettingsPath)
-            bVal = RegistrySetValue(hHandle, "SelectedCategory", CboCategory.SelectedValue)
+            RegistrySetValue(hHandle, "SelectedCategory", CboCategory.SelectedValue)
             ' Saved as three zero-padded widths, for example 214, 0 and 0 give "214:000:000".
             ' InitializeReg splits this on ":" to read it back.
-            bVal = RegistrySetValue(hHandle, "ColWidth", String.Format("{0:000}:{1:000}:{2:000}", lvwNotes.Columns(0).Width, lvwNotes.Columns(1).Width, lvwNotes.Columns(2).Width))
-            bVal = RegistrySetValue(hHandle, "DataFilePath", xmlApplicationData)
+            RegistrySetValue(hHandle, "ColWidth", String.Format("{0:000}:{1:000}:{2:000}", lvwNotes.Columns(0).Width, lvwNotes.Columns(1).Width, lvwNotes.Columns(2).Width))
+            RegistrySetValue(hHandle, "DataFilePath", xmlApplicationData)
             ' Clearing FileLock tells the companion application that the device no longer holds
             ' the data file.
-            bVal = RegistrySetValue(hHandle, "FileLock", String.Empty)
+            RegistrySetValue(hHandle, "FileLock", String.Empty)
         Catch ex As Exception
         Finally
-            If hHandle <> 0 Then bVal = RegistryCloseKey(hHandle)
+            If hHandle <> 0 Then RegistryCloseKey(hHandle)
         End Try
     End Sub
 
@@ -231,8 +230,7 @@ Public Class MainForm
         Dim sExist As String = String.Empty
         Try
             hHandle = RegistryOpenKey(RegSettingsPath) ' Open for reading
-            Dim sDataFilePath As String = String.Empty
-            sDataFilePath = RegistryGetValue(hHandle, "DataFilePath")
+            Dim sDataFilePath As String = RegistryGetValue(hHandle, "DataFilePath")
             If sDataFilePath.Trim <> String.Empty Then
                 xmlApplicationData = sDataFilePath
             End If
@@ -496,7 +494,6 @@ Public Class MainForm
         Dim iRetVal As Integer
         ' The count starts at 1, so the number imported is x - 1.
         Dim x As Integer = 1
-        Dim tot As Integer = lvwNotes.Items.Count
         If System.IO.File.Exists(sFilePath) Then
             Dim progressForm As New Progress
             progressForm.LblMessage.Text = "Importing records from " & sFilePath
@@ -593,8 +590,7 @@ Public Class MainForm
     End Sub
 
     Private Sub ExportToFile(ByVal sFilePath As String)
-        Dim ds As New DataSet
-        Dim tot As Integer = lvwNotes.Items.Count
+        Dim ds As DataSet
         ' Export never overwrites an existing file.
         If System.IO.File.Exists(sFilePath) Then
             MessageBox.Show("File already exists! Please try with a different name!")
@@ -617,19 +613,19 @@ Public Class MainForm
                 For Each drow As DataRow In ds.Tables(TableName).Rows
                     Dim sTmp As String = String.Empty
                     If Not IsDBNull(drow("title")) Then
-                        sTmp = CType(Chr(34) & drow("title") & Chr(34), String)
+                        sTmp = Chr(34) & drow("title") & Chr(34)
                     Else
                         sTmp = Chr(34) & Chr(34)
                     End If
                     sTmp = sTmp & ","
                     If Not IsDBNull(drow("desc")) Then
-                        sTmp = sTmp + CType(Chr(34) & drow("desc") & Chr(34), String)
+                        sTmp = sTmp & Chr(34) & drow("desc") & Chr(34)
                     Else
                         sTmp = sTmp & Chr(34) & Chr(34)
                     End If
                     sTmp = sTmp & ","
                     If Not IsDBNull(drow("datetime")) Then
-                        sTmp = sTmp + CType(Chr(34) & drow("datetime") & Chr(34), String)
+                        sTmp = sTmp & Chr(34) & drow("datetime") & Chr(34)
                     Else
                         sTmp = sTmp & Chr(34) & Chr(34)
                     End If
@@ -637,13 +633,13 @@ Public Class MainForm
                     If Not IsDBNull(drow("category")) Then
                         ' Category and importance are written as names, which ImportFile converts
                         ' back with GetCategoryId and GetPriorityValue.
-                        sTmp = sTmp + CType(Chr(34) & GetCategoryName(drow("category")) & Chr(34), String)
+                        sTmp = sTmp & Chr(34) & GetCategoryName(drow("category")) & Chr(34)
                     Else
                         sTmp = sTmp & Chr(34) & Chr(34)
                     End If
                     sTmp = sTmp & ","
                     If Not IsDBNull(drow("importance")) Then
-                        sTmp = sTmp & CType(Chr(34) & GetPriority(drow("importance")) & Chr(34), String)
+                        sTmp = sTmp & Chr(34) & GetPriority(drow("importance")) & Chr(34)
                     Else
                         sTmp = sTmp & Chr(34) & Chr(34)
                     End If
@@ -742,14 +738,12 @@ Public Class MainForm
                     If CboCategory.SelectedValue = 0 Then
                         appData.ClearAll(TableName)
                     Else
-                        Dim drow As DataRow
                         Dim drows() As DataRow
                         Dim i As Integer
                         ' "Undefined" takes the same rows that PopulateListView shows under it.
                         drows = appData.DataSet().Tables(TableName).Select(IIf(CboCategory.SelectedValue = -1, "IsNull(category, -1) = -1 or category < 0", "category = " & CboCategory.SelectedValue))
                         For i = 0 To drows.Length - 1
-                            drow = drows(i)
-                            drow.Delete()
+                            drows(i).Delete()
                         Next
                         ' Commits the deletions so the rows leave the table before the file is
                         ' saved.
@@ -943,7 +937,6 @@ Public Class MainForm
 
     Private Sub ProcessMessage(ByVal sMessageStr As String)
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-        Dim retVal As Integer
         Dim sNote As String
         Dim Data() As String
         Dim Ind As Integer
@@ -989,7 +982,7 @@ Public Class MainForm
 
                 Next
 
-                retVal = appData.Add(noteRecord, False)
+                appData.Add(noteRecord, False)
                 ' Notes that come from a message get image 4 rather than their importance icon, so
                 ' they stand out in the list.
                 AddListItem(noteRecord, miEmailIcon)

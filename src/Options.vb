@@ -32,7 +32,7 @@ Public Class Options
    End Sub
 
    Private Sub InitializeScrolling()
-      Dim iWindowHeight, iWindowWidth
+      Dim iWindowHeight, iWindowWidth As Integer
       iWindowHeight = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height
       iWindowWidth = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width
       ' The scroll bar is only used in landscape, where the working area is wider than it is tall.
@@ -75,11 +75,11 @@ Public Class Options
          ShowDate = ChkShowDate.Checked
          EnableSMS = ChkEnableSMS.Checked
 
-         Dim res As Boolean = RegistrySetValue(RegHandle, "FontSize", FontSize)
-         res = RegistrySetValue(RegHandle, "SortType", SortType)
-         res = RegistrySetValue(RegHandle, "SortField", SortField)
-         res = RegistrySetValue(RegHandle, "ShowDate", ShowDate)
-         res = RegistrySetValue(RegHandle, "EnableSMS", EnableSMS)
+         RegistrySetValue(RegHandle, "FontSize", FontSize)
+         RegistrySetValue(RegHandle, "SortType", SortType)
+         RegistrySetValue(RegHandle, "SortField", SortField)
+         RegistrySetValue(RegHandle, "ShowDate", ShowDate)
+         RegistrySetValue(RegHandle, "EnableSMS", EnableSMS)
          RegistryCloseKey(RegHandle)
 
          Me.DialogResult = DialogResult.OK

@@ -43,18 +43,18 @@ Partial Public Class ViewForm
     ''' 241, the line top is 239 and the text box height is 261 - 58 - 21 = 182.
     ''' </summary>
     Private Sub ViewForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim oHeight, oWidth As Object
+        Dim iHeight, iWidth As Integer
         ParentForm.Hide()
-        oHeight = Screen.PrimaryScreen.WorkingArea.Height - 5
-        oWidth = Screen.PrimaryScreen.WorkingArea.Width - 5
-        LblTitle.Width = oWidth
-        LblTitleLine.Width = oWidth
-        txtDesc.Width = oWidth
-        LblDescLine.Width = oWidth
-        LblDateTime.Width = oWidth
-        LblDateTime.Top = CInt(oHeight - LblDateTime.Height)
+        iHeight = Screen.PrimaryScreen.WorkingArea.Height - 5
+        iWidth = Screen.PrimaryScreen.WorkingArea.Width - 5
+        LblTitle.Width = iWidth
+        LblTitleLine.Width = iWidth
+        txtDesc.Width = iWidth
+        LblDescLine.Width = iWidth
+        LblDateTime.Width = iWidth
+        LblDateTime.Top = iHeight - LblDateTime.Height
         LblDescLine.Top = LblDateTime.Top - 2
-        txtDesc.Height = CInt(oHeight - txtDesc.Top - ((LblDateTime.Height) + (LblDescLine.Height)))
+        txtDesc.Height = iHeight - txtDesc.Top - (LblDateTime.Height + LblDescLine.Height)
         Cursor.Current = Cursors.Default
         RefreshDescription()
     End Sub

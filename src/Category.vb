@@ -1,6 +1,4 @@
-Imports Microsoft.WindowsMobile.PocketOutlook
 Imports System.Data
-Imports System.io
 
 Partial Public Class Category
     Inherits System.Windows.Forms.Form

@@ -662,7 +662,7 @@ Public Class MainForm
     End Sub
 
 #Region "Get ID or Name functions for the category in the import/export"
-    Public Function GetCategoryName(ByVal id As Integer)
+    Public Function GetCategoryName(ByVal id As Integer) As String
         Dim drow As DataRow
         ' "Undefined" is returned when the id has no row or a null name.
         Dim sName As String = "Undefined"
@@ -673,7 +673,7 @@ Public Class MainForm
         Return sName
     End Function
 
-    Public Function GetCategoryId(ByVal sName As String)
+    Public Function GetCategoryId(ByVal sName As String) As Integer
         If IsNothing(sName) Then
             ' Blank or unknown names map to -1, which is the "Undefined" entry.
             Return -1

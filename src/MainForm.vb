@@ -84,7 +84,7 @@ Public Class MainForm
                     ' Combo values are stored as strings and compared numerically here, so the "+"
                     ' below joins text rather than adding numbers.
                     If CboCategory.SelectedValue > 0 Then
-                        strSelect = "category = " + [CboCategory].SelectedValue
+                        strSelect = "category = " + CboCategory.SelectedValue
                     ElseIf CboCategory.SelectedValue = -1 Then
                         ' "Undefined" shows notes whose category is null or any negative value.
                         strSelect = "IsNull(category, -1) = -1 or category < 0"
@@ -307,7 +307,7 @@ Public Class MainForm
         ' Saved widths are used only when all three parts are present.
         If Not IsNothing(msArrayWidth) AndAlso msArrayWidth.Length >= 3 Then
             For ix = 0 To 2
-                lvwNotes.Columns(ix).Width() = msArrayWidth(ix)
+                lvwNotes.Columns(ix).Width = msArrayWidth(ix)
             Next
         End If
         SetFont(miFontSize)
